@@ -458,12 +458,12 @@ Public Class cls2DArithmetik
                 t = pVekQR.y
             End If
             Dim Param As Double
-            ' When R lies ahead of Q on that axis, a point between them gets (P − Q0) / t in [0,
-            ' 1]; e.g. Q0 = 0, P1 = 10, P = 2.5 gives 0.25. −1 marks a point before Q and −2 a
+            ' In either direction a point between Q and R gets (P − Q0) / t in [0, 1]; e.g. Q0 =
+            ' 0, P1 = 10, P = 2.5 gives 0.25. −1 marks a point before Q and −2 a
             ' point past R. Only this coordinate is tested, so a point off the line still gets a
             ' parameter.
             If t > 0 Then
-                If (Q0 - P) >= 0 And (P - P1) >= 0 Then
+                If (P - Q0) >= 0 And (P1 - P) >= 0 Then
                     Param = (P - Q0) / t
                 ElseIf (P - Q0) < 0 Then
                     Param = -1
@@ -471,8 +471,8 @@ Public Class cls2DArithmetik
                     Param = -2
                 End If
             Else
-                If (P1 - P) >= 0 And (P - Q0) >= 0 Then
-                    Param = (P1 - P) / t
+                If (Q0 - P) >= 0 And (P - P1) >= 0 Then
+                    Param = (P - Q0) / t
                 ElseIf (P1 - P) < 0 Then
                     Param = -1
                 Else

@@ -126,6 +126,19 @@ Public Class Arithmetik2DTests
         Assert.Equal(PointPositionCircle.CircleOn, o.PointPositionToCircle(New Point2D(0, 4.9), 5, 0.2))
     End Sub
 
+    '=== Job 7: Parameter zwischen Q und R, in beiden Richtungen
+    <Fact>
+    Public Sub Point2D_ParameterBetweenQAndR()
+        Dim q As New Point2D(0, 0), r As New Point2D(10, 0)
+        Assert.Equal(0.25, New Point2D(2.5, 0).ParameterOfPointOnLineFromPointToPoint(q, r), 9)
+        Assert.Equal(-1.0, New Point2D(-1, 0).ParameterOfPointOnLineFromPointToPoint(q, r))
+        Assert.Equal(-2.0, New Point2D(11, 0).ParameterOfPointOnLineFromPointToPoint(q, r))
+        Assert.Equal(0.25, New Point2D(7.5, 0).ParameterOfPointOnLineFromPointToPoint(r, q), 9)
+        Assert.Equal(-1.0, New Point2D(11, 0).ParameterOfPointOnLineFromPointToPoint(r, q))
+        Assert.Equal(-2.0, New Point2D(-1, 0).ParameterOfPointOnLineFromPointToPoint(r, q))
+        Assert.Equal(0.6, New Point2D(1, 3).ParameterOfPointOnLineFromPointToPoint(New Point2D(0, 0), New Point2D(1, 5)), 9)
+    End Sub
+
     '=== Job 8: Punkt zum Kreis
     <Fact>
     Public Sub PointAgainstCircle()
