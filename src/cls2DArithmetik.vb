@@ -441,29 +441,29 @@ Public Class cls2DArithmetik
             Dim pVekQR As Point2D
 
             pVekQR = R - Q
-            Dim Idx As Boolean
+            Dim AlongX As Boolean
             ' Only the coordinate in which R − Q spans more is compared. This makes the divisor t
             ' the larger component, which is zero only when Q and R coincide.
-            Idx = (Math.Abs(pVekQR.x) >= Math.Abs(pVekQR.y))
-            Dim t, P, Q0, P1 As Double
-            If Idx Then
+            AlongX = (Math.Abs(pVekQR.x) >= Math.Abs(pVekQR.y))
+            Dim t, P, Q0, R0 As Double
+            If AlongX Then
                 P = Me.x
                 Q0 = Q.x
-                P1 = R.x
+                R0 = R.x
                 t = pVekQR.x
             Else
                 P = Me.y
                 Q0 = Q.y
-                P1 = R.y
+                R0 = R.y
                 t = pVekQR.y
             End If
             Dim Param As Double
             ' In either direction a point between Q and R gets (P − Q0) / t in [0, 1]; e.g. Q0 =
-            ' 0, P1 = 10, P = 2.5 gives 0.25. −1 marks a point before Q and −2 a
+            ' 0, R0 = 10, P = 2.5 gives 0.25. −1 marks a point before Q and −2 a
             ' point past R. Only this coordinate is tested, so a point off the line still gets a
             ' parameter.
             If t > 0 Then
-                If (P - Q0) >= 0 And (P1 - P) >= 0 Then
+                If (P - Q0) >= 0 And (R0 - P) >= 0 Then
                     Param = (P - Q0) / t
                 ElseIf (P - Q0) < 0 Then
                     Param = -1
@@ -471,9 +471,9 @@ Public Class cls2DArithmetik
                     Param = -2
                 End If
             Else
-                If (Q0 - P) >= 0 And (P - P1) >= 0 Then
+                If (Q0 - P) >= 0 And (P - R0) >= 0 Then
                     Param = (P - Q0) / t
-                ElseIf (P1 - P) < 0 Then
+                ElseIf (R0 - P) < 0 Then
                     Param = -1
                 Else
                     Param = -2
