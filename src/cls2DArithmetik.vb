@@ -756,7 +756,6 @@ Public Class cls2DArithmetik
         ' =======================================
         Public Function PointOnLineNearestPoint(ByRef p As Point2D) As Point2D
             Dim c1 As Double
-            Dim p1 As Point2D
 
             ' c1 is the signed distance of p times |N|, positive on the side N points to. Example:
             ' the line y = 2 with N = (0, 1), c = −2 and p = (5, 7) gives c1 = 5 and the foot (5,
@@ -768,8 +767,7 @@ Public Class cls2DArithmetik
             End If
             ' Scale sets the length of N to c1, so subtracting moves p along the normal onto the
             ' line. A zero N leaves p unchanged.
-            p1 = New Point2D(p - N.Scale(c1))
-            Return p1
+            Return p - N.Scale(c1)
         End Function
 
 
@@ -793,7 +791,6 @@ Public Class cls2DArithmetik
         ' Übergabeparameter: m : Zweite Linie "Punkt1, Punkt2 durch Linie m"
         ' =======================================
         Public Function PointIntersectWithLine(ByVal m As Line2D) As Point2D
-            Dim p1 As New Point2D(0.0, 0.0)
             Dim pTMP As Point2D
             Dim Denom As Double
 
