@@ -918,7 +918,7 @@ Public Class cls2DArithmetik
             r = cCircle.r
         End Sub
 
-        Public Sub New(ByVal P As cls2DArithmetik.Point2D, ByVal Rad As Double)
+        Public Sub New(ByVal P As Point2D, ByVal Rad As Double)
             C = New Point2D(P)
             ' The constructors store Rad as given; only the Radius setter takes the absolute
             ' value.
@@ -1004,10 +1004,10 @@ Public Class cls2DArithmetik
         End Function
 
         '====================================== 
-        ' Operator "==" - Vergleicht zwei circle2D  --> True bei Übereinstimmung, False wenn nicht gleich.
-        ' über DEFTOL tolerierte gleichheit
+        ' Operator "==" - Vergleicht zwei Circle2D  --> True bei Übereinstimmung, False wenn nicht gleich.
+        ' über DEF_TOL tolerierte gleichheit
         '======================================
-        Public Shared Operator =(ByVal a As circle2D, ByVal b As circle2D) As Boolean
+        Public Shared Operator =(ByVal a As Circle2D, ByVal b As Circle2D) As Boolean
 
             ' Prüfung auf Übereinstimmung
             Return System.Math.Abs(a.CenterX - b.CenterX) <= DEF_TOL And System.Math.Abs(a.CenterY - b.CenterY) <= DEF_TOL And System.Math.Abs(a.Radius - b.Radius) <= DEF_TOL
@@ -1015,10 +1015,10 @@ Public Class cls2DArithmetik
         End Operator
 
         '====================================== 
-        ' Operator "<>" - Vergleicht zwei circle2D  --> True bei nicht übereinstimmung, False wenn gleich.
-        ' über DEFTOL tolerierte ungleichheit
+        ' Operator "<>" - Vergleicht zwei Circle2D  --> True bei nicht übereinstimmung, False wenn gleich.
+        ' über DEF_TOL tolerierte ungleichheit
         '======================================
-        Public Shared Operator <>(ByVal a As circle2D, ByVal b As circle2D) As Boolean
+        Public Shared Operator <>(ByVal a As Circle2D, ByVal b As Circle2D) As Boolean
 
             ' Prüfung auf Übereinstimmung
             Return System.Math.Abs(a.CenterX - b.CenterX) > DEF_TOL Or System.Math.Abs(a.CenterY - b.CenterY) > DEF_TOL Or System.Math.Abs(a.Radius - b.Radius) > DEF_TOL
